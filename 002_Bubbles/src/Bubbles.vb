@@ -1,0 +1,87 @@
+Imports System.Drawing
+Imports System.Drawing.Drawing2D
+Imports System.Collections
+
+
+Partial Public Class Bubbles
+    Private BubbleList As ArrayList
+    Public Sub New()
+        BubbleList = New ArrayList
+    End Sub
+    Private Structure BubbleData
+        Dim Location As Point
+        Dim Color As Color
+        Dim Mass As Integer
+        Dim LastLevel As Double
+        Dim Growing As Boolean
+        Dim Channel As Integer
+    End Structure
+    Public Function Draw(ByVal Channels As Integer, ByVal Levels() As Double, ByVal Size As System.Drawing.Size) As Image
+        Using Image As New Bitmap(Size.Width, Size.Height)
+            ' Penalty is both the grow and shrink step: 500x500 gives 500/50 = 10. Below about
+            ' 25x25 it rounds to 0, so bubbles stop changing size and are never removed.
+            Dim Penalty As Integer = Math.Sqrt(Size.Width * Size.Height) / 50
+            If BubbleList.Count = 0 Then
+                For i As Integer = 0 To Channels - 1
+                    BubbleList.Add(CreateBubble(i, Levels(i), Size))
+                Next
+            End If
+            Dim Parg As BubbleData
+            ' The loop bound is fixed at the start, so bubbles added inside wait until the next
+            ' frame.
+            For i As Integer = 0 To BubbleList.Count - 1
+                Parg = BubbleList(i)
+                If Parg.Growing Then
+                    If Parg.LastLevel < Levels(Parg.Channel) Then
+                        If Parg.Growing Then
+                            Parg.Mass += Penalty
+                            Dim C As Integer = Int(Rnd() * 128) + 128
+                            Parg.Color = Color.FromArgb(255, C, C, 255)
+                        End If
+                        Parg.Growing = True
+                    ElseIf Parg.LastLevel > Levels(Parg.Channel) Then
+                        If Parg.Growing Then
+                            BubbleList.Add(CreateBubble(Parg.Channel, Levels(Parg.Channel), Size))
+                            ' Channel -1 detaches the old bubble, and the check below keeps it
+                            ' from reading Levels(-1).
+                            Parg.Channel = -1
+                        End If
+                        Parg.Growing = False
+                    End If
+                    If Parg.Channel > -1 Then
+                        Parg.LastLevel = Levels(Parg.Channel)
+                    End If
+                Else
+                    If Parg.Mass > 1 Then
+                        Parg.Mass -= Penalty
+                    Else
+                        Parg.Mass = 0
+                    End If
+                End If
+                ' BubbleData is a structure, so Parg is a copy; without this write-back the
+                ' changes are lost.
+                BubbleList(i) = Parg
+            Next
+
+            For i As Integer = BubbleList.Count - 1 To 0 Step -1
+                If BubbleList(i).Mass = 0 And Not BubbleList(i).Growing Then
+                    BubbleList.RemoveAt(i)
+                End If
+            Next
+
+            Using Graphici As Graphics = Graphics.FromImage(Image)
+                Graphici.Clear(Color.Transparent)
+                For i As Integer = 0 To BubbleList.Count - 1
+                    Parg = BubbleList(i)
+                    If Parg.Mass > 1 Then
+                        Dim br As New System.Drawing.SolidBrush(Parg.Color)
+                        Dim pen As New System.Drawing.Pen(br)
+                        Graphici.DrawEllipse(pen, CInt(Parg.Location.X - (Parg.Mass / 2)), CInt(Parg.Location.Y - (Parg.Mass / 2)), Parg.Mass, Parg.Mass)
+                    End If
+                Next
+            End Using
+            ' The Bitmap is disposed when Using ends, so a clone is returned.
+            Draw = Image.Clone()
+        End Using
+    End Function
+End Class
