@@ -84,4 +84,14 @@ Partial Public Class Bubbles
             Draw = Image.Clone()
         End Using
     End Function
+    Private Function CreateBubble(ByVal Channel As Integer, ByVal Level As Double, ByVal Size As Size) As BubbleData
+        ' A new bubble starts growing with no mass, somewhere inside the picture.
+        Dim Bubble As New BubbleData
+        Bubble.Channel = Channel
+        Bubble.LastLevel = Level
+        Bubble.Growing = True
+        Bubble.Mass = 0
+        Bubble.Location = New Point(Int(Rnd() * Size.Width), Int(Rnd() * Size.Height))
+        Return Bubble
+    End Function
 End Class

@@ -167,5 +167,10 @@ Partial Public Class Spheres
             PointA = pA
             PointB = pB
         End Sub
+
+        Sub New(ByVal xA As Single, ByVal yA As Single, ByVal xB As Single, ByVal yB As Single)
+            PointA = New PointF(xA, yA)
+            PointB = New PointF(xB, yB)
+        End Sub
     End Structure
 End Class
