@@ -74,9 +74,11 @@ Partial Public Class Bubbles
                 For i As Integer = 0 To BubbleList.Count - 1
                     Parg = BubbleList(i)
                     If Parg.Mass > 1 Then
-                        Dim br As New System.Drawing.SolidBrush(Parg.Color)
-                        Dim pen As New System.Drawing.Pen(br)
-                        Graphici.DrawEllipse(pen, CInt(Parg.Location.X - (Parg.Mass / 2)), CInt(Parg.Location.Y - (Parg.Mass / 2)), Parg.Mass, Parg.Mass)
+                        Using br As New System.Drawing.SolidBrush(Parg.Color)
+                            Using pen As New System.Drawing.Pen(br)
+                                Graphici.DrawEllipse(pen, CInt(Parg.Location.X - (Parg.Mass / 2)), CInt(Parg.Location.Y - (Parg.Mass / 2)), Parg.Mass, Parg.Mass)
+                            End Using
+                        End Using
                     End If
                 Next
             End Using
