@@ -169,8 +169,7 @@ Partial Public Class Spheres
         End Sub
 
         Sub New(ByVal xA As Single, ByVal yA As Single, ByVal xB As Single, ByVal yB As Single)
-            PointA = New PointF(xA, yA)
-            PointB = New PointF(xB, yB)
+            Me.New(New PointF(xA, yA), New PointF(xB, yB))
         End Sub
     End Structure
 End Class
