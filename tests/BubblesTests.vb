@@ -1,5 +1,5 @@
 Public Class BubblesTests
-    ' 500x500 makes Penalty, the step a bubble grows or shrinks by each frame, 10 pixels.
+    ' 500x500 makes MassStep, the step a bubble grows or shrinks by each frame, 10 pixels.
     Private Shared ReadOnly Area As New Size(500, 500)
 
     ' Draws one frame for each level of a single channel, on one instance, and returns the

@@ -16,51 +16,51 @@ Partial Public Class Bubbles
         Dim Growing As Boolean
         Dim Channel As Integer
     End Structure
-    Public Function Draw(ByVal Channels As Integer, ByVal Levels() As Double, ByVal Size As System.Drawing.Size) As Image
+    Public Function Draw(ByVal Channels As Integer, ByVal Levels() As Double, ByVal Size As Size) As Image
         Using Image As New Bitmap(Size.Width, Size.Height)
-            ' Penalty is both the grow and shrink step: 500x500 gives 500/50 = 10. Below about
+            ' MassStep is both the grow and shrink step: 500x500 gives 500/50 = 10. Below about
             ' 25x25 it rounds to 0, so bubbles stop changing size and are never removed.
-            Dim Penalty As Integer = Math.Sqrt(Size.Width * Size.Height) / 50
+            Dim MassStep As Integer = Math.Sqrt(Size.Width * Size.Height) / 50
             If BubbleList.Count = 0 Then
                 For i As Integer = 0 To Channels - 1
                     BubbleList.Add(CreateBubble(i, Levels(i), Size))
                 Next
             End If
-            Dim Parg As BubbleData
+            Dim Bubble As BubbleData
             ' The loop bound is fixed at the start, so bubbles added inside wait until the next
             ' frame.
             For i As Integer = 0 To BubbleList.Count - 1
-                Parg = BubbleList(i)
-                If Parg.Growing Then
-                    If Parg.LastLevel < Levels(Parg.Channel) Then
-                        If Parg.Growing Then
-                            Parg.Mass += Penalty
+                Bubble = BubbleList(i)
+                If Bubble.Growing Then
+                    If Bubble.LastLevel < Levels(Bubble.Channel) Then
+                        If Bubble.Growing Then
+                            Bubble.Mass += MassStep
                             Dim C As Integer = Int(Rnd() * 128) + 128
-                            Parg.Color = Color.FromArgb(255, C, C, 255)
+                            Bubble.Color = Color.FromArgb(255, C, C, 255)
                         End If
-                        Parg.Growing = True
-                    ElseIf Parg.LastLevel > Levels(Parg.Channel) Then
-                        If Parg.Growing Then
-                            BubbleList.Add(CreateBubble(Parg.Channel, Levels(Parg.Channel), Size))
+                        Bubble.Growing = True
+                    ElseIf Bubble.LastLevel > Levels(Bubble.Channel) Then
+                        If Bubble.Growing Then
+                            BubbleList.Add(CreateBubble(Bubble.Channel, Levels(Bubble.Channel), Size))
                             ' Channel -1 detaches the old bubble, and the check below keeps it
                             ' from reading Levels(-1).
-                            Parg.Channel = -1
+                            Bubble.Channel = -1
                         End If
-                        Parg.Growing = False
+                        Bubble.Growing = False
                     End If
-                    If Parg.Channel > -1 Then
-                        Parg.LastLevel = Levels(Parg.Channel)
+                    If Bubble.Channel > -1 Then
+                        Bubble.LastLevel = Levels(Bubble.Channel)
                     End If
                 Else
-                    If Parg.Mass > 1 Then
-                        Parg.Mass -= Penalty
+                    If Bubble.Mass > 1 Then
+                        Bubble.Mass -= MassStep
                     Else
-                        Parg.Mass = 0
+                        Bubble.Mass = 0
                     End If
                 End If
-                ' BubbleData is a structure, so Parg is a copy; without this write-back the
+                ' BubbleData is a structure, so Bubble is a copy; without this write-back the
                 ' changes are lost.
-                BubbleList(i) = Parg
+                BubbleList(i) = Bubble
             Next
 
             For i As Integer = BubbleList.Count - 1 To 0 Step -1
@@ -69,14 +69,14 @@ Partial Public Class Bubbles
                 End If
             Next
 
-            Using Graphici As Graphics = Graphics.FromImage(Image)
-                Graphici.Clear(Color.Transparent)
+            Using g As Graphics = Graphics.FromImage(Image)
+                g.Clear(Color.Transparent)
                 For i As Integer = 0 To BubbleList.Count - 1
-                    Parg = BubbleList(i)
-                    If Parg.Mass > 1 Then
-                        Using br As New System.Drawing.SolidBrush(Parg.Color)
-                            Using pen As New System.Drawing.Pen(br)
-                                Graphici.DrawEllipse(pen, CInt(Parg.Location.X - (Parg.Mass / 2)), CInt(Parg.Location.Y - (Parg.Mass / 2)), Parg.Mass, Parg.Mass)
+                    Bubble = BubbleList(i)
+                    If Bubble.Mass > 1 Then
+                        Using br As New SolidBrush(Bubble.Color)
+                            Using pen As New Pen(br)
+                                g.DrawEllipse(pen, CInt(Bubble.Location.X - (Bubble.Mass / 2)), CInt(Bubble.Location.Y - (Bubble.Mass / 2)), Bubble.Mass, Bubble.Mass)
                             End Using
                         End Using
                     End If
