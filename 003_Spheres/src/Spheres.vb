@@ -14,7 +14,6 @@ Partial Public Class Spheres
     Private pLoc() As Integer '' Phase shift
 
     Public Function Draw(ByVal Channels As Integer, ByVal Levels() As Double, ByVal Size As Size) As Image
-        Dim nSize As New Size(Size.Width / 2, Size.Height / 2)
         Using OrigImg As New Bitmap(Size.Width, Size.Height)
             Using g As Graphics = Graphics.FromImage(OrigImg)
                 g.Clear(Color.Transparent)
@@ -69,7 +68,7 @@ Partial Public Class Spheres
                     End If
                 End If '' End of phase shift
 
-                '' Draw sheres
+                '' Draw spheres
                 For i = 0 To Channels - 1
                     ' Diameter in pixels; for example, height 200, 4 channels, level 50 gives 0.5
                     ' * 200 / 2 = 50. Levels must hold at least Channels values.
@@ -78,9 +77,9 @@ Partial Public Class Spheres
                         If elSize >= 2 Then
                             ' The midpoint of the inner and outer points, which lies on the 0.75
                             ' radius ellipse.
-                            Dim LLoc As New Point(Math.Abs(el.Item(pLoc(i)).PointA.X - el.Item(pLoc(i)).PointB.X) / 2 + IIf(el.Item(pLoc(i)).PointA.X < el.Item(pLoc(i)).PointB.X, el.Item(pLoc(i)).PointA.X, el.Item(pLoc(i)).PointB.X),
-                                                Math.Abs(el.Item(pLoc(i)).PointA.Y - el.Item(pLoc(i)).PointB.Y) / 2 + IIf(el.Item(pLoc(i)).PointA.Y < el.Item(pLoc(i)).PointB.Y, el.Item(pLoc(i)).PointA.Y, el.Item(pLoc(i)).PointB.Y))
-                            Dim sphere As New Rectangle(LLoc.X - (elSize) / 2, LLoc.Y - (elSize) / 2, elSize, elSize)
+                            Dim Centre As New Point(Math.Abs(el.Item(pLoc(i)).PointA.X - el.Item(pLoc(i)).PointB.X) / 2 + IIf(el.Item(pLoc(i)).PointA.X < el.Item(pLoc(i)).PointB.X, el.Item(pLoc(i)).PointA.X, el.Item(pLoc(i)).PointB.X),
+                                                  Math.Abs(el.Item(pLoc(i)).PointA.Y - el.Item(pLoc(i)).PointB.Y) / 2 + IIf(el.Item(pLoc(i)).PointA.Y < el.Item(pLoc(i)).PointB.Y, el.Item(pLoc(i)).PointA.Y, el.Item(pLoc(i)).PointB.Y))
+                            Dim sphere As New Rectangle(Centre.X - elSize / 2, Centre.Y - elSize / 2, elSize, elSize)
                             DrawPath.AddEllipse(sphere)
                             Using PGB As New PathGradientBrush(DrawPath)
                                 Select Case i
@@ -136,16 +135,15 @@ Partial Public Class Spheres
     ''' Create a list with pairs of coordinates in it for each ellipse (internal, external).
     ''' </summary>
     ''' <returns>List with pairs of coordinates for each ellipse</returns>
-    Private Function PointPathGen(ByVal rect As Size) As List(Of PointPair)
-        Dim Pi As Double = Math.PI
-        Dim x1 As Integer = (rect.Width - 1) \ 2
-        Dim y1 As Integer = (rect.Height - 1) \ 2
-        Dim Ellipses As Integer = 120
-        Dim step1 As Double = Pi / (Ellipses / 2)
+    Private Function PointPathGen(ByVal Size As Size) As List(Of PointPair)
+        Dim x1 As Integer = (Size.Width - 1) \ 2
+        Dim y1 As Integer = (Size.Height - 1) \ 2
+        Dim PointCount As Integer = 120
+        Dim step1 As Double = Math.PI / (PointCount / 2)
         ' One step is 3 degrees, so the list starts at 30 degrees and t falls on each point.
         Dim t As Double = 10 * step1
         Dim ListofCoordinates As New List(Of PointPair)
-        For i As Integer = 0 To Ellipses - 1
+        For i As Integer = 0 To PointCount - 1
             ' The outer points lie at 0.9 of each half-axis and the inner points at 0.6.
             Dim xA As Single = x1 + x1 * Math.Cos(t) * 0.9
             Dim yA As Single = y1 + y1 * Math.Sin(t) * 0.9
